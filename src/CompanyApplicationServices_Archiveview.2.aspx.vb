@@ -1,0 +1,2 @@
+Partial Class CompanyApplicationServices_Archiveview
+End Class
