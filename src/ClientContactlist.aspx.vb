@@ -697,8 +697,8 @@ Public Class ClientContactlist
                     StartRec = (nPageNo - 1) * DisplayRecs + 1
                     If StartRec <= 0 Then
                         StartRec = 1
-                    ElseIf StartRec >= (TotalRecs - 1) \ DisplayRecs * DisplayRecs + 1 Then
-                        StartRec = (TotalRecs - 1) \ DisplayRecs * DisplayRecs + 1
+                    ElseIf StartRec >= ((TotalRecs - 1) \ DisplayRecs) * DisplayRecs + 1 Then
+                        StartRec = ((TotalRecs - 1) \ DisplayRecs) * DisplayRecs + 1
                     End If
                     ClientContact.StartRecordNumber = StartRec
                 End If
@@ -713,12 +713,12 @@ Public Class ClientContactlist
             ElseIf StartRec > TotalRecs Then ' Check if valid start record counter
                 ' A start beyond the total moves to the last page. For example, a saved start of
                 ' 61 with 45 records and 20 per page becomes 41.
-                StartRec = (TotalRecs - 1) \ DisplayRecs * DisplayRecs + 1 ' Reset start record counter
+                StartRec = ((TotalRecs - 1) \ DisplayRecs) * DisplayRecs + 1 ' Reset start record counter
                 ClientContact.StartRecordNumber = StartRec
             ElseIf (StartRec - 1) Mod DisplayRecs <> 0 Then
                 ' A start that falls inside a page is moved back to that page's first record. For
                 ' example, 27 with 20 per page becomes 21.
-                StartRec = (StartRec - 1) \ DisplayRecs * DisplayRecs + 1 ' Point to page boundary
+                StartRec = ((StartRec - 1) \ DisplayRecs) * DisplayRecs + 1 ' Point to page boundary
                 ClientContact.StartRecordNumber = StartRec
             End If
         End Sub

@@ -517,8 +517,8 @@ Public Class CompanyApplicationServices_Archiveview
                     StartRec = (nPageNo - 1) * DisplayRecs + 1
                     If StartRec <= 0 Then
                         StartRec = 1
-                    ElseIf StartRec >= (TotalRecs - 1) \ DisplayRecs * DisplayRecs + 1 Then
-                        StartRec = (TotalRecs - 1) \ DisplayRecs * DisplayRecs + 1
+                    ElseIf StartRec >= ((TotalRecs - 1) \ DisplayRecs) * DisplayRecs + 1 Then
+                        StartRec = ((TotalRecs - 1) \ DisplayRecs) * DisplayRecs + 1
                     End If
                     CompanyApplicationServices_Archive.StartRecordNumber = StartRec
                 End If
@@ -532,12 +532,12 @@ Public Class CompanyApplicationServices_Archiveview
             ElseIf StartRec > TotalRecs Then ' Avoid starting record > total records
                 ' Integer division truncates toward zero, so with TotalRecs 0 this gives (-1 \ 10)
                 ' * 10 + 1 = 1, not a negative start.
-                StartRec = (TotalRecs - 1) \ DisplayRecs * DisplayRecs + 1
+                StartRec = ((TotalRecs - 1) \ DisplayRecs) * DisplayRecs + 1
                 CompanyApplicationServices_Archive.StartRecordNumber = StartRec
             ElseIf (StartRec - 1) Mod DisplayRecs <> 0 Then
                 ' Snap to the start of the page that holds the record. With DisplayRecs 10,
                 ' StartRec 17 becomes (16 \ 10) * 10 + 1 = 11.
-                StartRec = (StartRec - 1) \ DisplayRecs * DisplayRecs + 1 ' Point to page boundary
+                StartRec = ((StartRec - 1) \ DisplayRecs) * DisplayRecs + 1 ' Point to page boundary
                 CompanyApplicationServices_Archive.StartRecordNumber = StartRec
             End If
         End Sub
