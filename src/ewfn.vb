@@ -773,6 +773,42 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
             End Get
         End Property
 
+        ' Add a row (column name, value pairs)
+        Public Function Insert(ByVal row As OrderedDictionary) As Boolean
+            Dim names As New List(Of String)
+            For Each name As String In row.Keys
+                names.Add(name)
+            Next
+            Return Conn.Execute("INSERT INTO [dbo].[" & TableName & "] ([" & String.Join("], [", names.ToArray()) & "]) VALUES (@" & String.Join(", @", names.ToArray()) & ")", row) > 0
+        End Function
+
+        ' Update the current record (its key fields' values) with a row of column name, value pairs
+        Public Function Update(ByVal row As OrderedDictionary) As Boolean
+            Dim params As New OrderedDictionary
+            Dim sets As New List(Of String)
+            For Each name As String In row.Keys
+                sets.Add("[" & name & "] = @" & name)
+                params(name) = row(name)
+            Next
+            Return Conn.Execute("UPDATE [dbo].[" & TableName & "] SET " & String.Join(", ", sets.ToArray()) & " WHERE " & KeyWhere(params, Nothing), params) > 0
+        End Function
+
+        ' Delete a row (column name, value pairs, with the key columns)
+        Public Function Delete(ByVal row As OrderedDictionary) As Boolean
+            Dim params As New OrderedDictionary
+            Return Conn.Execute("DELETE FROM [dbo].[" & TableName & "] WHERE " & KeyWhere(params, row), params) > 0
+        End Function
+
+        ' Key condition with parameters, from a row or else the key fields' current values
+        Private Function KeyWhere(ByVal params As OrderedDictionary, ByVal row As OrderedDictionary) As String
+            Dim conds As New List(Of String)
+            For Each fld As cField In KeyFields
+                conds.Add(fld.FldExpression & " = @key_" & fld.FldVar)
+                params("key_" & fld.FldVar) = If(row Is Nothing, fld.CurrentValue, row(fld.FldName))
+            Next
+            Return String.Join(" AND ", conds.ToArray())
+        End Function
+
         ' Row attributes
         Public ReadOnly Property RowAttributes() As String
             Get
@@ -805,6 +841,27 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
         End Sub
 
         Public Sub Row_Rendered()
+        End Sub
+
+        Public Function Row_Inserting(ByVal rsold As OrderedDictionary, ByVal rsnew As OrderedDictionary) As Boolean
+            Return True
+        End Function
+
+        Public Sub Row_Inserted(ByVal rsold As OrderedDictionary, ByVal rsnew As OrderedDictionary)
+        End Sub
+
+        Public Function Row_Updating(ByVal rsold As OrderedDictionary, ByVal rsnew As OrderedDictionary) As Boolean
+            Return True
+        End Function
+
+        Public Sub Row_Updated(ByVal rsold As OrderedDictionary, ByVal rsnew As OrderedDictionary)
+        End Sub
+
+        Public Function Row_Deleting(ByVal rs As OrderedDictionary) As Boolean
+            Return True
+        End Function
+
+        Public Sub Row_Deleted(ByVal rs As OrderedDictionary)
         End Sub
 
         Public Sub Dispose() Implements IDisposable.Dispose

@@ -45,3 +45,23 @@ function ew_Click(e, row) {
 	var cls = ew_RowTable(row).getAttribute("data-rowselectclass");
 	ew_ToggleClass(row, cls, (" " + row.className + " ").indexOf(" " + cls + " ") < 0);
 }
+
+// Form checks: an error names the field and stops the submit
+function ew_OnError(page, elm, msg) {
+	alert(msg);
+	if (elm.focus) elm.focus();
+	return false;
+}
+function ew_HasValue(elm) {
+	if (!elm.type && elm.length) { // checkbox or radio list
+		for (var i = 0; i < elm.length; i++)
+			if (elm[i].checked) return true;
+		return false;
+	}
+	if (elm.type == "checkbox" || elm.type == "radio")
+		return elm.checked;
+	return elm.value.replace(/^\s+|\s+$/g, "") != "";
+}
+function ew_CheckInteger(value) {
+	return value == "" || /^[+-]?\d+$/.test(value.replace(/^\s+|\s+$/g, ""));
+}
