@@ -21,3 +21,15 @@ INSERT INTO [ClientContactType] VALUES (1, 'Email'), (2, 'Phone');
 WITH RECURSIVE [n]([i]) AS (SELECT 1 UNION ALL SELECT [i] + 1 FROM [n] WHERE [i] < 45)
 INSERT INTO [ClientContact] ([CompanyID], [RegisteredFromApplicationID], [ClientID], [ClientContactTypeID], [Contact], [IsActive], [Sort], [CreateDate])
 SELECT 1 + [i] % 2, 2 - [i] % 2, 1 + [i] % 3, CASE WHEN [i] = 45 THEN NULL ELSE 1 + [i] % 2 END, printf('contact%02d@example.com', [i]), [i] % 2, [i], printf('2026-03-%02d 09:%02d:00', 1 + [i] % 28, [i]) FROM [n];
+
+CREATE TABLE [ApplicationServices] ([ApplicationServiceID] INTEGER PRIMARY KEY, [ApplicationID] INT, [ServiceName] NVARCHAR(100), [ServiceDescription] NVARCHAR(500));
+CREATE TABLE [Currency] ([CurrencyID] INTEGER PRIMARY KEY, [Name_Unused] NVARCHAR(50));
+CREATE TABLE [CompanyApplicationServices] ([ComAppServ_ID] INTEGER PRIMARY KEY, [CompanyID] INT, [ApplicationID] INT, [ApplicationServiceID] INT, [FromDate] DATETIME, [ToDate] DATETIME, [Notes] NVARCHAR(500), [IsActive] BIT, [Price] DECIMAL(18,2), [CurrencyID] INT, [IsPaid] BIT, [PayDate] DATETIME, [Email] NVARCHAR(100), [UserID_Add] INT, [Date_Add] DATETIME, [UserID_Edit] INT, [Date_Edit] DATETIME);
+CREATE TABLE [CompanyApplicationServices_Archive] ([ID] INTEGER PRIMARY KEY, [ComAppServ_ID] INT, [CompanyID] INT, [ApplicationID] INT, [ApplicationServiceID] INT, [FromDate] DATETIME, [ToDate] DATETIME, [Notes] NVARCHAR(500), [IsActive] BIT, [Price] DECIMAL(18,2), [CurrencyID] INT, [IsPaid] BIT, [PayDate] DATETIME, [Email] NVARCHAR(100), [UserID_Add] INT, [Date_Add] DATETIME, [UserID_Edit] INT, [Date_Edit] DATETIME, [Action] NVARCHAR(20), [ActionDate] DATETIME);
+
+INSERT INTO [ApplicationServices] VALUES (1, 2, 'Hotel Booking', 'Book hotel rooms from the app'), (2, 1, 'Flight Search', 'Search and compare flights'), (3, NULL, 'Car Rental', NULL);
+INSERT INTO [Currency] VALUES (1, 'Euro'), (2, 'US Dollar');
+INSERT INTO [CompanyApplicationServices] VALUES (1, 1, 2, 1, '2026-01-05 00:00:00', '2026-12-31 00:00:00', 'Yearly plan', 1, 120.5, 2, 1, '2026-01-10 00:00:00', 'billing@bluesky.example', 1, '2026-01-05 08:30:00', 2, '2026-02-01 17:45:10');
+INSERT INTO [CompanyApplicationServices_Archive] VALUES
+ (1, 1, 1, 2, 1, '2026-01-05 00:00:00', '2026-12-31 00:00:00', 'Yearly plan', 1, 99.75, 1, 0, '2026-01-10 00:00:00', NULL, 1, '2026-01-05 08:30:00', 2, '2026-02-01 17:45:10', 'Update', '2026-02-01 17:45:10'),
+ (2, 1, NULL, NULL, NULL, NULL, NULL, NULL, 0, NULL, NULL, 1, NULL, 'archive@sunrise.example', NULL, NULL, NULL, NULL, 'Delete', '2026-02-03 09:00:00');

@@ -1,4 +1,4 @@
-<%@ Page Language="vb" MasterPageFile="masterpage.master" CodeFile="CompanyApplicationServices_Archiveview.aspx.vb" CodePage="65001" Inherits="CompanyApplicationServices_Archiveview" ClassName="CompanyApplicationServices_Archiveview" %>
+<%@ Page Language="vb" MasterPageFile="masterpage.master" CodeBehind="CompanyApplicationServices_Archiveview.aspx.vb" CodePage="65001" Inherits="CompanyApplicationServices_Archiveview" ClassName="CompanyApplicationServices_Archiveview" %>
 <asp:Content ID="Content" ContentPlaceHolderID="Content" runat="server">
 <%
 If ew_Empty(CompanyApplicationServices_Archive.Export) Then

@@ -1,6 +1,6 @@
 Imports System.Data.SqlClient
 
-Public Class CompanyApplicationServices_Archiveview
+Partial Public Class CompanyApplicationServices_Archiveview
     Inherits AspNetMaker9_Travel_System_Centralized
     Implements System.Web.SessionState.IRequiresSessionState
 

@@ -1,6 +1,6 @@
-Namespace ASP
 Public Class ApplicationServicesview
     Inherits AspNetMaker9_Travel_System_Centralized
+    Implements System.Web.SessionState.IRequiresSessionState
 
     Public ApplicationServices_view As cApplicationServices_view
 
@@ -666,4 +666,3 @@ Public Class ApplicationServicesview
         End Sub
     End Class
 End Class
-End Namespace
