@@ -21,3 +21,5 @@ INSERT INTO [ClientContactType] VALUES (1, 'Email'), (2, 'Phone');
 WITH RECURSIVE [n]([i]) AS (SELECT 1 UNION ALL SELECT [i] + 1 FROM [n] WHERE [i] < 45)
 INSERT INTO [ClientContact] ([CompanyID], [RegisteredFromApplicationID], [ClientID], [ClientContactTypeID], [Contact], [IsActive], [Sort], [CreateDate])
 SELECT 1 + [i] % 2, 2 - [i] % 2, 1 + [i] % 3, CASE WHEN [i] = 45 THEN NULL ELSE 1 + [i] % 2 END, printf('contact%02d@example.com', [i]), [i] % 2, [i], printf('2026-03-%02d 09:%02d:00', 1 + [i] % 28, [i]) FROM [n];
+
+CREATE TABLE [AgentsDictionary] ([AgentID] INTEGER PRIMARY KEY, [LanguageID] INT, [AgentName] NVARCHAR(100));

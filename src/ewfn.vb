@@ -231,6 +231,11 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
         Return CDate(value).ToString(sFormat, Globalization.CultureInfo.InvariantCulture)
     End Function
 
+    ' Integer check of a form value, as the client script's ew_CheckInteger (empty passes)
+    Public Shared Function ew_CheckInteger(ByVal value As Object) As Boolean
+        Return System.Text.RegularExpressions.Regex.IsMatch(Trim(value), "^([+-]?[0-9]+)?$")
+    End Function
+
     Public Shared Function ew_HtmlEncode(ByVal value As Object) As String
         Return HttpUtility.HtmlEncode(Convert.ToString(value))
     End Function
