@@ -33,3 +33,4 @@ INSERT INTO [CompanyApplicationServices] VALUES (1, 1, 2, 1, '2026-01-05 00:00:0
 INSERT INTO [CompanyApplicationServices_Archive] VALUES
  (1, 1, 1, 2, 1, '2026-01-05 00:00:00', '2026-12-31 00:00:00', 'Yearly plan', 1, 99.75, 1, 0, '2026-01-10 00:00:00', NULL, 1, '2026-01-05 08:30:00', 2, '2026-02-01 17:45:10', 'Update', '2026-02-01 17:45:10'),
  (2, 1, NULL, NULL, NULL, NULL, NULL, NULL, 0, NULL, NULL, 1, NULL, 'archive@sunrise.example', NULL, NULL, NULL, NULL, 'Delete', '2026-02-03 09:00:00');
+CREATE TABLE [AgentsDictionary] ([AgentID] INTEGER PRIMARY KEY, [LanguageID] INT, [AgentName] NVARCHAR(100));
