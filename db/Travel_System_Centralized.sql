@@ -21,3 +21,12 @@ INSERT INTO [ClientContactType] VALUES (1, 'Email'), (2, 'Phone');
 WITH RECURSIVE [n]([i]) AS (SELECT 1 UNION ALL SELECT [i] + 1 FROM [n] WHERE [i] < 45)
 INSERT INTO [ClientContact] ([CompanyID], [RegisteredFromApplicationID], [ClientID], [ClientContactTypeID], [Contact], [IsActive], [Sort], [CreateDate])
 SELECT 1 + [i] % 2, 2 - [i] % 2, 1 + [i] % 3, CASE WHEN [i] = 45 THEN NULL ELSE 1 + [i] % 2 END, printf('contact%02d@example.com', [i]), [i] % 2, [i], printf('2026-03-%02d 09:%02d:00', 1 + [i] % 28, [i]) FROM [n];
+
+CREATE TABLE [CompanyBranchDictionary] ([BranchID] INT NOT NULL, [LanguageID] INT NOT NULL, [Name] NVARCHAR(100), [Address] NVARCHAR(200), [UserID_Add] INT, [Date_Add] DATETIME, [UserID_Edit] INT, [Date_Edit] DATETIME, PRIMARY KEY ([BranchID], [LanguageID]));
+INSERT INTO [CompanyBranchDictionary] VALUES (1, 1, 'Head Office', '12 Harbour Road', 1, '2026-01-05 08:30:00', 2, '2026-02-10 17:45:00'),
+ (1, 2, 'Siege', '12 Route du Port', 2, '2026-01-06 09:00:00', NULL, NULL),
+ (2, 1, 'City Branch', '4 Market Street', 1, '2026-01-07 10:15:00', NULL, NULL),
+ (3, 1, 'Airport Desk', 'Terminal 2', 1, '2026-01-08 11:00:00', NULL, NULL),
+ (3, 2, 'Comptoir Aeroport', 'Terminal 2', 1, '2026-01-08 11:05:00', NULL, NULL);
+CREATE TABLE [UserLanguage] ([UserLanguageID] INTEGER PRIMARY KEY, [CompanyID] INT, [LanguageCode] NVARCHAR(10), [UserID] INT, [UserID_Add] INT, [Date_Add] DATETIME, [UserID_Edit] INT, [Date_Edit] DATETIME);
+INSERT INTO [UserLanguage] VALUES (1, 1, 'en', 1, 1, '2026-01-05 08:30:00', NULL, NULL), (2, 1, 'fr', 2, 1, '2026-01-05 08:31:00', NULL, NULL);

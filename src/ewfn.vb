@@ -288,6 +288,17 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
     Public Shared Sub ew_DeleteTmpImages()
     End Sub
 
+    ' View value of a user field: the user's full name, the value itself when no user has it
+    Public Shared Function ew_UserFullName(ByVal userid As Object) As Object
+        If ew_Empty(userid) Then Return DBNull.Value
+        Dim params As New OrderedDictionary
+        params("UserID") = userid
+        Dim dr As SqlDataReader = Conn.GetTempDataReader("SELECT [FullName] FROM [dbo].[Users] WHERE [UserID] = @UserID", params)
+        If dr.Read() Then userid = dr("FullName")
+        Conn.CloseTempDataReader()
+        Return userid
+    End Function
+
     Public Shared Sub ew_SetDebugMsg(ByVal msg As String)
         HttpContext.Current.Trace.Write(msg)
     End Sub
@@ -355,13 +366,14 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
             Return New SqlCommand(sql, Conn, Trans).ExecuteReader()
         End Function
 
-        Public Function GetTempDataReader(ByVal sql As String) As SqlDataReader
+        ' Reader on the temporary connection, with the statement's values as parameters if given
+        Public Function GetTempDataReader(ByVal sql As String, Optional ByVal params As OrderedDictionary = Nothing) As SqlDataReader
             CloseTempDataReader()
             If TempConn Is Nothing Then
                 TempConn = New SqlConnection(ConnectionString)
                 TempConn.Open()
             End If
-            TempReader = New SqlCommand(sql, TempConn).ExecuteReader()
+            TempReader = Command(sql, TempConn, Nothing, params).ExecuteReader()
             Return TempReader
         End Function
 
@@ -376,11 +388,16 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
 
         ' Run a statement with its values as parameters (@name, value pairs)
         Public Function Execute(ByVal sql As String, ByVal params As OrderedDictionary) As Integer
-            Dim cmd As New SqlCommand(sql, Conn, Trans)
+            Return Command(sql, Conn, Trans, params).ExecuteNonQuery()
+        End Function
+
+        Private Shared Function Command(ByVal sql As String, ByVal cn As SqlConnection, ByVal tr As SqlTransaction, ByVal params As OrderedDictionary) As SqlCommand
+            Dim cmd As New SqlCommand(sql, cn, tr)
+            If params Is Nothing Then Return cmd
             For Each name As String In params.Keys
                 cmd.Parameters.AddWithValue("@" & name, IIf(ew_Empty(params(name)), DBNull.Value, params(name)))
             Next
-            Return cmd.ExecuteNonQuery()
+            Return cmd
         End Function
 
         ' Current row as name/value pairs
@@ -669,6 +686,38 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
                 Return sUrl
             End Get
         End Property
+
+        ' Keys of the chosen records: the key in the query string, or else every posted key_m; a
+        ' key of several fields is an array of their values (posted joined with ",")
+        Public Function GetRecordKeys() As ArrayList
+            Dim keys As New ArrayList
+            Dim values As New List(Of String)
+            For Each fld As cField In KeyFields
+                If ew_Get(fld.FldVar) <> "" Then values.Add(ew_Get(fld.FldVar))
+            Next
+            If values.Count = KeyFields.Length Then
+                keys.Add(If(values.Count = 1, values(0), values.ToArray()))
+            ElseIf HttpContext.Current.Request.Form.GetValues("key_m") IsNot Nothing Then
+                For Each key As String In HttpContext.Current.Request.Form.GetValues("key_m")
+                    keys.Add(If(KeyFields.Length = 1, key, key.Split(","c)))
+                Next
+            End If
+            Return keys
+        End Function
+
+        ' One filter for all the record keys (sets the key fields); empty when there is none
+        Public Function GetKeyFilter() As String
+            Dim sFilter As String = ""
+            For Each key As Object In GetRecordKeys()
+                Dim values() As String = If(TypeOf key Is String(), key, New String() {key})
+                If values.Length <> KeyFields.Length Then Continue For
+                For i As Integer = 0 To values.Length - 1
+                    KeyFields(i).CurrentValue = values(i)
+                Next
+                sFilter &= IIf(sFilter = "", "", " OR ") & "(" & KeyFilter & ")"
+            Next
+            Return sFilter
+        End Function
 
         ' Statement for a filter and an order
         Private Function BuildSql(ByVal filter As String, ByVal orderBy As String) As String

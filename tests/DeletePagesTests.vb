@@ -1,0 +1,65 @@
+Public Class DeletePagesTests
+
+    <Fact>
+    Public Sub DeleteAUserLanguage()
+        Dim visitor As Site = Site.SignedIn()
+        Dim html As String = visitor.Page("UserLanguagedelete.aspx?UserLanguageID=2")
+        Assert.Contains("<div>fr</div>", html)
+        Assert.Contains("<div>Staff Member</div>", html)
+        Assert.Contains("name=""key_m"" id=""key_m"" value=""2""", html)
+        Assert.Equal("UserLanguagelist.aspx", Site.RedirectedTo(visitor.Post("UserLanguagedelete.aspx?UserLanguageID=2", "a_delete", "D", "key_m", "2")))
+        Assert.Equal("UserLanguagelist.aspx", Site.RedirectedTo(visitor.Get("UserLanguagedelete.aspx?UserLanguageID=2")))
+        Assert.Contains("<p class=""ewSuccessMessage"">Delete succeeded</p>", visitor.Page("UserLanguagedelete.aspx?UserLanguageID=1"))
+    End Sub
+
+    <Fact>
+    Public Sub DeleteABranchDictionaryEntry()
+        Dim visitor As Site = Site.SignedIn()
+        Dim html As String = visitor.Page("CompanyBranchDictionarydelete.aspx?BranchID=2&LanguageID=1")
+        For Each value As String In {"<div>City Branch</div>", "<div>4 Market Street</div>", "<div>Site Administrator</div>", "<div>07/01/2026 10:15:00</div>", "value=""2,1"""}
+            Assert.Contains(value, html)
+        Next
+        Assert.Equal("CompanyBranchDictionarylist.aspx", Site.RedirectedTo(visitor.Post("CompanyBranchDictionarydelete.aspx?BranchID=2&LanguageID=1", "a_delete", "D", "key_m", "2,1")))
+        Assert.Equal("CompanyBranchDictionarylist.aspx", Site.RedirectedTo(visitor.Get("CompanyBranchDictionaryview.aspx?BranchID=2&LanguageID=1")))
+    End Sub
+
+    <Fact>
+    Public Sub NoKeyReturnsToTheList()
+        Dim visitor As Site = Site.SignedIn()
+        Assert.Equal("UserLanguagelist.aspx", Site.RedirectedTo(visitor.Get("UserLanguagedelete.aspx")))
+        Assert.Equal("CompanyBranchDictionarylist.aspx", Site.RedirectedTo(visitor.Get("CompanyBranchDictionarydelete.aspx?BranchID=1")))
+    End Sub
+
+    <Fact>
+    Public Sub WithoutDeletePermissionBackToTheList()
+        Dim visitor As Site = Site.SignedIn("staff", "staff123")
+        Assert.Equal("UserLanguagelist.aspx", Site.RedirectedTo(visitor.Post("UserLanguagedelete.aspx?UserLanguageID=1", "a_delete", "D", "key_m", "1")))
+        Assert.Equal("CompanyBranchDictionarylist.aspx", Site.RedirectedTo(visitor.Post("CompanyBranchDictionarydelete.aspx?BranchID=1&LanguageID=1", "a_delete", "D", "key_m", "1,1")))
+        ' The records are still there
+        Site.SignedIn().Page("UserLanguagedelete.aspx?UserLanguageID=1")
+        Site.SignedIn().Page("CompanyBranchDictionaryview.aspx?BranchID=1&LanguageID=1")
+    End Sub
+
+    <Fact>
+    Public Sub SeveralKeysAtOnce()
+        Dim visitor As Site = Site.SignedIn()
+        Dim response As HttpResponseMessage = visitor.Post("CompanyBranchDictionarydelete.aspx", "key_m", "3,1", "key_m", "3,2")
+        Dim html As String = response.Content.ReadAsStringAsync().Result
+        For Each value As String In {"<div>Airport Desk</div>", "<div>Comptoir Aeroport</div>", "value=""3,1""", "value=""3,2"""}
+            Assert.Contains(value, html)
+        Next
+        Assert.Equal("CompanyBranchDictionarylist.aspx", Site.RedirectedTo(visitor.Post("CompanyBranchDictionarydelete.aspx", "a_delete", "D", "key_m", "3,1", "key_m", "3,2")))
+        Assert.Equal("CompanyBranchDictionarylist.aspx", Site.RedirectedTo(visitor.Get("CompanyBranchDictionarydelete.aspx?BranchID=3&LanguageID=1")))
+        Assert.Equal("CompanyBranchDictionarylist.aspx", Site.RedirectedTo(visitor.Get("CompanyBranchDictionarydelete.aspx?BranchID=3&LanguageID=2")))
+    End Sub
+
+    <Fact>
+    Public Sub PostedDeleteMatchingNothingKeepsTheNoRecordMessage()
+        Dim visitor As Site = Site.SignedIn()
+        ' Branch 1 exists, but not in language 9: the whole key must match
+        Assert.Equal("CompanyBranchDictionarylist.aspx", Site.RedirectedTo(visitor.Post("CompanyBranchDictionarydelete.aspx", "a_delete", "D", "key_m", "1,9")))
+        Dim html As String = visitor.Page("CompanyBranchDictionarydelete.aspx?BranchID=1&LanguageID=2")
+        Assert.Contains("<p class=""ewErrorMessage"">No records found</p>", html)
+        Assert.Contains("<div>Siege</div>", html)
+    End Sub
+End Class
