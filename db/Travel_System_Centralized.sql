@@ -34,3 +34,11 @@ INSERT INTO [CompanyApplicationServices_Archive] VALUES
  (1, 1, 1, 2, 1, '2026-01-05 00:00:00', '2026-12-31 00:00:00', 'Yearly plan', 1, 99.75, 1, 0, '2026-01-10 00:00:00', NULL, 1, '2026-01-05 08:30:00', 2, '2026-02-01 17:45:10', 'Update', '2026-02-01 17:45:10'),
  (2, 1, NULL, NULL, NULL, NULL, NULL, NULL, 0, NULL, NULL, 1, NULL, 'archive@sunrise.example', NULL, NULL, NULL, NULL, 'Delete', '2026-02-03 09:00:00');
 CREATE TABLE [AgentsDictionary] ([AgentID] INTEGER PRIMARY KEY, [LanguageID] INT, [AgentName] NVARCHAR(100));
+CREATE TABLE [CompanyBranchDictionary] ([BranchID] INT NOT NULL, [LanguageID] INT NOT NULL, [Name] NVARCHAR(100), [Address] NVARCHAR(200), [UserID_Add] INT, [Date_Add] DATETIME, [UserID_Edit] INT, [Date_Edit] DATETIME, PRIMARY KEY ([BranchID], [LanguageID]));
+INSERT INTO [CompanyBranchDictionary] VALUES (1, 1, 'Head Office', '12 Harbour Road', 1, '2026-01-05 08:30:00', 2, '2026-02-10 17:45:00'),
+ (1, 2, 'Siege', '12 Route du Port', 2, '2026-01-06 09:00:00', NULL, NULL),
+ (2, 1, 'City Branch', '4 Market Street', 1, '2026-01-07 10:15:00', NULL, NULL),
+ (3, 1, 'Airport Desk', 'Terminal 2', 1, '2026-01-08 11:00:00', NULL, NULL),
+ (3, 2, 'Comptoir Aeroport', 'Terminal 2', 1, '2026-01-08 11:05:00', NULL, NULL);
+CREATE TABLE [UserLanguage] ([UserLanguageID] INTEGER PRIMARY KEY, [CompanyID] INT, [LanguageCode] NVARCHAR(10), [UserID] INT, [UserID_Add] INT, [Date_Add] DATETIME, [UserID_Edit] INT, [Date_Edit] DATETIME);
+INSERT INTO [UserLanguage] VALUES (1, 1, 'en', 1, 1, '2026-01-05 08:30:00', NULL, NULL), (2, 1, 'fr', 2, 1, '2026-01-05 08:31:00', NULL, NULL);
