@@ -207,6 +207,11 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
         Return TypeOf value Is ArrayList
     End Function
 
+    ' Empty or an integer (as the client script's check)
+    Public Shared Function ew_CheckInteger(ByVal value As Object) As Boolean
+        Return Text.RegularExpressions.Regex.IsMatch(Convert.ToString(value), "^\s*([+-]?\d+)?\s*$")
+    End Function
+
     ' Add a filter with AND
     Public Shared Sub ew_AddFilter(ByRef filter As String, ByVal newfilter As String)
         If ew_Empty(newfilter) Then Return
