@@ -42,3 +42,8 @@ INSERT INTO [CompanyBranchDictionary] VALUES (1, 1, 'Head Office', '12 Harbour R
  (3, 2, 'Comptoir Aeroport', 'Terminal 2', 1, '2026-01-08 11:05:00', NULL, NULL);
 CREATE TABLE [UserLanguage] ([UserLanguageID] INTEGER PRIMARY KEY, [CompanyID] INT, [LanguageCode] NVARCHAR(10), [UserID] INT, [UserID_Add] INT, [Date_Add] DATETIME, [UserID_Edit] INT, [Date_Edit] DATETIME);
 INSERT INTO [UserLanguage] VALUES (1, 1, 'en', 1, 1, '2026-01-05 08:30:00', NULL, NULL), (2, 1, 'fr', 2, 1, '2026-01-05 08:31:00', NULL, NULL);
+CREATE TABLE [CompanyFAQ] ([FAQID] INTEGER PRIMARY KEY, [CompanyID] INT, [FAQName_Unused] NVARCHAR(100), [Sort] INT, [Show] BIT NOT NULL, [ApplicationIDs] NVARCHAR(255));
+INSERT INTO [CompanyFAQ] VALUES (1, 1, 'How do I book a trip?', 1, 1, '1'), (2, 1, 'Can I cancel a booking?', 2, 1, '1,2'), (3, 2, 'Where is my ticket?', 1, 1, '2'), (4, 2, 'How do I pay?', 2, 0, '1,2');
+CREATE TABLE [LogUsers] ([Id] INTEGER PRIMARY KEY, [DateTime] DATETIME, [Script] NVARCHAR(255), [User] NVARCHAR(255), [Action] NVARCHAR(255), [Table] NVARCHAR(255), [Field] NVARCHAR(255), [KeyValue] NTEXT, [OldValue] NTEXT, [NewValue] NTEXT);
+INSERT INTO [LogUsers] VALUES (1, '2026-03-01 09:00:00', 'ClientContactedit.aspx', 'admin', 'U', 'ClientContact', 'Contact', '1', 'old@example.com', 'new@example.com'),
+	(2, '2026-03-02 10:30:00', 'ClientContactedit.aspx', 'admin', 'U', 'ClientContact', 'IsActive', '2', '1', '0');

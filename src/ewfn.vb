@@ -207,6 +207,11 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
         Return TypeOf value Is ArrayList
     End Function
 
+    ' Empty or an integer (as the client script's check)
+    Public Shared Function ew_CheckInteger(ByVal value As Object) As Boolean
+        Return Text.RegularExpressions.Regex.IsMatch(Convert.ToString(value), "^\s*([+-]?\d+)?\s*$")
+    End Function
+
     ' Add a filter with AND
     Public Shared Sub ew_AddFilter(ByRef filter As String, ByVal newfilter As String)
         If ew_Empty(newfilter) Then Return
@@ -229,11 +234,6 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
         If sFormat Is Nothing Then Return value
         If format > 8 Then sFormat &= " HH:mm:ss"
         Return CDate(value).ToString(sFormat, Globalization.CultureInfo.InvariantCulture)
-    End Function
-
-    ' Integer check of a form value, as the client script's ew_CheckInteger (empty passes)
-    Public Shared Function ew_CheckInteger(ByVal value As Object) As Boolean
-        Return System.Text.RegularExpressions.Regex.IsMatch(Trim(value), "^([+-]?[0-9]+)?$")
     End Function
 
     Public Shared Function ew_HtmlEncode(ByVal value As Object) As String
