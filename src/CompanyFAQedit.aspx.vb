@@ -279,7 +279,7 @@ Public Class CompanyFAQedit
         Function ValidateForm() As Boolean
             Dim sFormError As String = ""
             For Each fld As cField In New cField() {CompanyFAQ.CompanyID, CompanyFAQ.FAQName_Unused, CompanyFAQ.Sort, CompanyFAQ.ApplicationIDs}
-                If ew_Empty(Trim(fld.FormValue)) Then ew_AddMessage(sFormError, Language.Phrase("EnterRequiredField") & " " & fld.FldCaption)
+                If ew_Empty(Trim(fld.FormValue)) Then ew_AddMessage(sFormError, Language.Phrase("EnterRequiredField") & " - " & fld.FldCaption)
             Next
             If Not ew_CheckInteger(CompanyFAQ.Sort.FormValue) Then ew_AddMessage(sFormError, CompanyFAQ.Sort.FldErrMsg)
 
