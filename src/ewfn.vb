@@ -326,12 +326,6 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
             End Get
         End Property
 
-        Public ReadOnly Property PageID() As String
-            Get
-                Return m_PageID
-            End Get
-        End Property
-
         Public ReadOnly Property PageObjName() As String
             Get
                 Return m_PageObjName
@@ -454,7 +448,6 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
         Public FldExpression As String
         Public Visible As Boolean = True
         Public CurrentValue As Object
-        Public OldValue As Object
         Public ViewValue As Object
         Public EditValue As Object
         Public FormValue As Object
