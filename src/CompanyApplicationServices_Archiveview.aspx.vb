@@ -552,14 +552,15 @@ Partial Public Class CompanyApplicationServices_Archiveview
             ' Load SQL based on filter
             CompanyApplicationServices_Archive.CurrentFilter = sFilter
             Dim sSql As String = CompanyApplicationServices_Archive.SQL
-            ' Any error while reading counts as "no record", the same as an empty result.
+            ' An error while reading is reported as the failure message.
             Try
                 dr = Conn.GetTempDataReader(sSql)
                 If Not dr.Read() Then
                     Return False
                 End If
                 LoadRowValues(dr) ' Load row values
-            Catch
+            Catch e As Exception
+                FailureMessage = e.Message
                 Return False
             Finally
                 ' The Finally block runs on the early returns too, so the temp reader is closed on
@@ -908,7 +909,7 @@ Partial Public Class CompanyApplicationServices_Archiveview
                 ' A null address gets no link. Otherwise the link uses the view value when it is
                 ' not empty, and falls back to the stored value.
                 If Not IsDBNull(CompanyApplicationServices_Archive.zEmail.CurrentValue) Then
-                    CompanyApplicationServices_Archive.zEmail.HrefValue = Iif(ew_NotEmpty(CompanyApplicationServices_Archive.zEmail.ViewValue), Convert.ToString(CompanyApplicationServices_Archive.zEmail.ViewValue), Convert.ToString(CompanyApplicationServices_Archive.zEmail.CurrentValue)) ' Add prefix/suffix
+                    CompanyApplicationServices_Archive.zEmail.HrefValue = "mailto:" & Iif(ew_NotEmpty(CompanyApplicationServices_Archive.zEmail.ViewValue), Convert.ToString(CompanyApplicationServices_Archive.zEmail.ViewValue), Convert.ToString(CompanyApplicationServices_Archive.zEmail.CurrentValue)) ' Add prefix/suffix
                     CompanyApplicationServices_Archive.zEmail.LinkAttrs("target") = "_blank" ' Add target
                     ' In export output the link is passed through ew_ConvertFullUrl.
                     If CompanyApplicationServices_Archive.Export <> "" Then CompanyApplicationServices_Archive.zEmail.HrefValue = ew_ConvertFullUrl(Convert.ToString(CompanyApplicationServices_Archive.zEmail.HrefValue))

@@ -315,6 +315,7 @@ Partial Public Class CompanyBranchDictionarydelete
                         CompanyBranchDictionary.Delete(row)
                     Catch e As Exception
                         If ewDebug Then Throw
+                        Conn.RollbackTrans() ' Rollback changes
                         FailureMessage = e.Message
                         Return False
                     End Try

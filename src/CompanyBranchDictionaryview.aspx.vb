@@ -244,7 +244,8 @@ Public Class CompanyBranchDictionaryview
                 Dim dr As SqlDataReader = Conn.GetTempDataReader(CompanyBranchDictionary.SQL)
                 If Not dr.Read() Then Return False
                 LoadRowValues(dr)
-            Catch
+            Catch e As Exception
+                FailureMessage = e.Message
                 Return False
             Finally
                 Conn.CloseTempDataReader()

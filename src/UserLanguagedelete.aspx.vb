@@ -597,6 +597,7 @@ Partial Public Class UserLanguagedelete
                         UserLanguage.Delete(row)
                     Catch e As Exception
                         If ewDebug Then Throw
+                        Conn.RollbackTrans() ' Rollback changes
                         FailureMessage = e.Message
                         Return False
                     End Try

@@ -1,3 +1,5 @@
+Imports Microsoft.Data.Sqlite
+
 Public Class DeletePagesTests
 
     <Fact>
@@ -51,6 +53,27 @@ Public Class DeletePagesTests
         Assert.Equal("CompanyBranchDictionarylist.aspx", Site.RedirectedTo(visitor.Post("CompanyBranchDictionarydelete.aspx", "a_delete", "D", "key_m", "3,1", "key_m", "3,2")))
         Assert.Equal("CompanyBranchDictionarylist.aspx", Site.RedirectedTo(visitor.Get("CompanyBranchDictionarydelete.aspx?BranchID=3&LanguageID=1")))
         Assert.Equal("CompanyBranchDictionarylist.aspx", Site.RedirectedTo(visitor.Get("CompanyBranchDictionarydelete.aspx?BranchID=3&LanguageID=2")))
+    End Sub
+
+    <Fact>
+    Public Sub ARefusedRowDeleteKeepsTheRowsDeletedBeforeIt()
+        ' The database refuses to delete the second row of each batch (DB, as scripts/test.sh sets it)
+        Using db As New SqliteConnection("Data Source=" & Environment.GetEnvironmentVariable("DB"))
+            db.Open()
+            Dim cmd As SqliteCommand = db.CreateCommand()
+            cmd.CommandText = "INSERT INTO [UserLanguage] ([UserLanguageID], [LanguageCode]) VALUES (10, 'de'), (11, 'it');" &
+                "INSERT INTO [CompanyBranchDictionary] ([BranchID], [LanguageID], [Name]) VALUES (9, 1, 'North Desk'), (9, 2, 'Bureau Nord');" &
+                "CREATE TRIGGER [KeepLanguage] BEFORE DELETE ON [UserLanguage] WHEN old.[UserLanguageID] = 11 BEGIN SELECT RAISE(ABORT, 'kept'); END;" &
+                "CREATE TRIGGER [KeepBranch] BEFORE DELETE ON [CompanyBranchDictionary] WHEN old.[BranchID] = 9 AND old.[LanguageID] = 2 BEGIN SELECT RAISE(ABORT, 'kept'); END"
+            cmd.ExecuteNonQuery()
+        End Using
+        Dim visitor As Site = Site.SignedIn()
+        For Each pair As String() In {({"UserLanguagedelete.aspx", "10", "11", "<div>de</div>"}), ({"CompanyBranchDictionarydelete.aspx", "9,1", "9,2", "<div>North Desk</div>"})}
+            Dim response As HttpResponseMessage = visitor.Post(pair(0), "a_delete", "D", "key_m", pair(1), "key_m", pair(2))
+            Dim html As String = response.Content.ReadAsStringAsync().Result
+            Assert.Contains("'kept'", html)
+            Assert.Contains(pair(3), html)
+        Next
     End Sub
 
     <Fact>

@@ -76,8 +76,8 @@ Public Class ViewPagesTests
             Assert.DoesNotContain("ValidateRequired", html)
         Next
         Assert.Equal("<div>Hotel Booking</div>", Cell(visitor.Page(Service & "1&export=print"), "ServiceName"))
-        ' Links in the printed page are full addresses
-        Assert.Contains("<a href=""" & Site.BaseUrl & "archive@sunrise.example"" target=""_blank"">", visitor.Page(Archive & "2&export=print"))
+        ' The printed page's email link is a full mail address
+        Assert.Contains("<a href=""mailto:archive@sunrise.example"" target=""_blank"">", visitor.Page(Archive & "2&export=print"))
     End Sub
 
     <Fact>
@@ -94,7 +94,7 @@ Public Class ViewPagesTests
         For Each fld As String In {"CompanyID", "ApplicationID", "ApplicationServiceID", "CurrencyID", "UserID_Add", "UserID_Edit", "FromDate", "Price"}
             Assert.Equal("<div></div>", Cell(html, fld))
         Next
-        Assert.Contains("<a href=""archive@sunrise.example"" target=""_blank"">archive@sunrise.example</a>", Cell(html, "zEmail"))
+        Assert.Contains("<a href=""mailto:archive@sunrise.example"" target=""_blank"">archive@sunrise.example</a>", Cell(html, "zEmail"))
         Assert.Equal("<div></div>", Cell(visitor.Page(Service & "3"), "ApplicationID"))
     End Sub
 End Class

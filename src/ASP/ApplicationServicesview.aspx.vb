@@ -433,16 +433,17 @@ Public Class ApplicationServicesview
             Dim sSql As String = ApplicationServices.SQL
             Try
                 dr = Conn.GetTempDataReader(sSql)
-                ' Only the first row is read. Any exception while querying is swallowed and
-                ' reported as "no record", and the Finally block closes the temporary reader even
-                ' on those early returns.
+                ' Only the first row is read. An exception while querying is reported as the
+                ' failure message, and the Finally block closes the temporary reader even on
+                ' those early returns.
                 If dr.Read() Then
                     LoadRowValues(dr) ' Load row values
                     Return True
                 Else
                     Return False
                 End If
-            Catch
+            Catch e As Exception
+                FailureMessage = e.Message
                 Return False
             Finally
                 Conn.CloseTempDataReader()
