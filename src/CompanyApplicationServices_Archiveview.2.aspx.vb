@@ -1,2 +1,0 @@
-Partial Class CompanyApplicationServices_Archiveview
-End Class
