@@ -232,14 +232,14 @@ Public Class ClientContactlist
             ' Without the token setting every request counts as a page request. With it, a "t" in
             ' the query string overrides a posted "t", and a request carrying neither is rejected.
             If ClientContact.UseTokenInUrl Then
-                Dim UseToken As Boolean = False
+                Dim bPageRequest As Boolean = False
                 If Not ObjForm Is Nothing Then
-                    UseToken = (ClientContact.TableVar = ObjForm.GetValue("t"))
+                    bPageRequest = (ClientContact.TableVar = ObjForm.GetValue("t"))
                 End If
                 If ew_Get("t") <> "" Then
-                    UseToken = (ClientContact.TableVar = ew_Get("t"))
+                    bPageRequest = (ClientContact.TableVar = ew_Get("t"))
                 End If
-                Return UseToken
+                Return bPageRequest
             Else
                 Return True
             End If

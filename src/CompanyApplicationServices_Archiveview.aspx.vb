@@ -576,33 +576,33 @@ Partial Public Class CompanyApplicationServices_Archiveview
             If dr Is Nothing Then
                 Return
             End If
-            Dim rs As System.Collections.Specialized.OrderedDictionary = Conn.GetRow(dr)
+            Dim row As System.Collections.Specialized.OrderedDictionary = Conn.GetRow(dr)
 
             ' Call Row Selected event
-            CompanyApplicationServices_Archive.Row_Selected(rs)
-            CompanyApplicationServices_Archive.ID.DbValue = rs("ID")
-            CompanyApplicationServices_Archive.ComAppServ_ID.DbValue = rs("ComAppServ_ID")
-            CompanyApplicationServices_Archive.CompanyID.DbValue = rs("CompanyID")
-            CompanyApplicationServices_Archive.ApplicationID.DbValue = rs("ApplicationID")
-            CompanyApplicationServices_Archive.ApplicationServiceID.DbValue = rs("ApplicationServiceID")
-            CompanyApplicationServices_Archive.FromDate.DbValue = rs("FromDate")
-            CompanyApplicationServices_Archive.ToDate.DbValue = rs("ToDate")
-            CompanyApplicationServices_Archive.Notes.DbValue = rs("Notes")
+            CompanyApplicationServices_Archive.Row_Selected(row)
+            CompanyApplicationServices_Archive.ID.DbValue = row("ID")
+            CompanyApplicationServices_Archive.ComAppServ_ID.DbValue = row("ComAppServ_ID")
+            CompanyApplicationServices_Archive.CompanyID.DbValue = row("CompanyID")
+            CompanyApplicationServices_Archive.ApplicationID.DbValue = row("ApplicationID")
+            CompanyApplicationServices_Archive.ApplicationServiceID.DbValue = row("ApplicationServiceID")
+            CompanyApplicationServices_Archive.FromDate.DbValue = row("FromDate")
+            CompanyApplicationServices_Archive.ToDate.DbValue = row("ToDate")
+            CompanyApplicationServices_Archive.Notes.DbValue = row("Notes")
             ' The flag is stored as the string "1" or "0" so that RenderRow can compare it as
             ' text. A null value gives "0".
-            CompanyApplicationServices_Archive.IsActive.DbValue = Iif(ew_ConvertToBool(rs("IsActive")), "1", "0")
-            CompanyApplicationServices_Archive.Price.DbValue = rs("Price")
-            CompanyApplicationServices_Archive.CurrencyID.DbValue = rs("CurrencyID")
-            CompanyApplicationServices_Archive.IsPaid.DbValue = Iif(ew_ConvertToBool(rs("IsPaid")), "1", "0")
-            CompanyApplicationServices_Archive.PayDate.DbValue = rs("PayDate")
+            CompanyApplicationServices_Archive.IsActive.DbValue = Iif(ew_ConvertToBool(row("IsActive")), "1", "0")
+            CompanyApplicationServices_Archive.Price.DbValue = row("Price")
+            CompanyApplicationServices_Archive.CurrencyID.DbValue = row("CurrencyID")
+            CompanyApplicationServices_Archive.IsPaid.DbValue = Iif(ew_ConvertToBool(row("IsPaid")), "1", "0")
+            CompanyApplicationServices_Archive.PayDate.DbValue = row("PayDate")
             ' The database column "Email" maps to the field zEmail.
-            CompanyApplicationServices_Archive.zEmail.DbValue = rs("Email")
-            CompanyApplicationServices_Archive.UserID_Add.DbValue = rs("UserID_Add")
-            CompanyApplicationServices_Archive.Date_Add.DbValue = rs("Date_Add")
-            CompanyApplicationServices_Archive.UserID_Edit.DbValue = rs("UserID_Edit")
-            CompanyApplicationServices_Archive.Date_Edit.DbValue = rs("Date_Edit")
-            CompanyApplicationServices_Archive.Action.DbValue = rs("Action")
-            CompanyApplicationServices_Archive.ActionDate.DbValue = rs("ActionDate")
+            CompanyApplicationServices_Archive.zEmail.DbValue = row("Email")
+            CompanyApplicationServices_Archive.UserID_Add.DbValue = row("UserID_Add")
+            CompanyApplicationServices_Archive.Date_Add.DbValue = row("Date_Add")
+            CompanyApplicationServices_Archive.UserID_Edit.DbValue = row("UserID_Edit")
+            CompanyApplicationServices_Archive.Date_Edit.DbValue = row("Date_Edit")
+            CompanyApplicationServices_Archive.Action.DbValue = row("Action")
+            CompanyApplicationServices_Archive.ActionDate.DbValue = row("ActionDate")
         End Sub
 
         '

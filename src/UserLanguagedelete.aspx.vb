@@ -98,7 +98,7 @@ Partial Public Class UserLanguagedelete
 
         ' Show message
         Sub ShowMessage()
-            Dim sHtml As String
+            Dim sErrorMessage As String
             Dim sMessage As String = Message
             Message_Showing(sMessage, "")
             If ew_NotEmpty(sMessage) Then ' Message in Session, display
@@ -112,10 +112,10 @@ Partial Public Class UserLanguagedelete
                 ew_Write("<p class=""ewSuccessMessage"">" & sSuccessMessage & "</p>")
                 ew_Session("Travel_System_Centralized_Success_Message") = "" ' Clear message in Session
             End If
-            sHtml = FailureMessage
-            Message_Showing(sHtml, "failure")
-            If ew_NotEmpty(sHtml) Then ' Message in Session, display
-                ew_Write("<p class=""ewErrorMessage"">" & sHtml & "</p>")
+            sErrorMessage = FailureMessage
+            Message_Showing(sErrorMessage, "failure")
+            If ew_NotEmpty(sErrorMessage) Then ' Message in Session, display
+                ew_Write("<p class=""ewErrorMessage"">" & sErrorMessage & "</p>")
                 ew_Session("Travel_System_Centralized_Failure_Message") = "" ' Clear message in Session
             End If
         End Sub

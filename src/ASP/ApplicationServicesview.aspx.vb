@@ -11,17 +11,17 @@ Public Class ApplicationServicesview
 
     ''' <summary>
     ''' These are shared by every instance of the page. They are filled once, by the first
-    ''' constructor that finds initialized False.
+    ''' constructor that finds __initialized False.
     ''' </summary>
-    Private Shared initialized As Boolean
-    Private Shared stringResource As Object
-    Private Shared fileDependencies As Object
+    Private Shared __initialized As Boolean
+    Private Shared __stringResource As Object
+    Private Shared __fileDependencies As Object
 
     <DebuggerNonUserCode()>
     Public Sub New()
         Me.AppRelativeVirtualPath = "~/Admin/ApplicationServicesview.aspx"
-        If Not initialized Then
-            stringResource = Me.ReadStringResource()
+        If Not __initialized Then
+            __stringResource = Me.ReadStringResource()
             ' VB array bounds are inclusive, so (5) gives six slots, 0 to 5.
             Dim dependencies(5) As String
             dependencies(0) = "~/Admin/ApplicationServicesview.aspx"
@@ -32,8 +32,8 @@ Public Class ApplicationServicesview
             dependencies(5) = "~/Admin/ApplicationServicesview.aspx.vb"
             ' An edit to any file listed here invalidates the built page, including the menu and
             ' master page it renders inside.
-            fileDependencies = Me.GetWrappedFileDependencies(dependencies)
-            initialized = True
+            __fileDependencies = Me.GetWrappedFileDependencies(dependencies)
+            __initialized = True
         End If
         ' ScriptTimeout is in seconds, so 30000000 is about 347 days (30000000 / 86400).
         Me.Server.ScriptTimeout = 30000000
@@ -166,9 +166,9 @@ Public Class ApplicationServicesview
         MyBase.FrameworkInitialize()
         ' The string resource pointer must be set before the control tree is built, because
         ' RenderContent reads those chunks by offset.
-        Me.SetStringResourcePointer(stringResource, 0)
+        Me.SetStringResourcePointer(__stringResource, 0)
         BuildControlTree(Me)
-        Me.AddWrappedFileDependencies(fileDependencies)
+        Me.AddWrappedFileDependencies(__fileDependencies)
     End Sub
 
     <DebuggerNonUserCode()>
