@@ -265,7 +265,6 @@ Public Class ApplicationServicesview
             End If
             gsExport = ApplicationServices.Export ' Get export parameter, used in header
             gsExportFile = ApplicationServices.TableVar ' Get export file, used in header
-            Dim sCharset As String = IIf(ew_NotEmpty("utf-8"), ";charset=utf-8", "")
             If (ew_Get("ApplicationServiceID") <> "") Then
                 ' The export file name gets the key appended with "_". For example, TableVar "X"
                 ' and ID 5 give "X_5".
@@ -329,7 +328,6 @@ Public Class ApplicationServicesview
         '
         Sub Page_Main()
             Dim sReturnUrl As String = ""
-            Dim bMatchRecord As Boolean = False
             If IsPageRequest() Then ' Validate request
                 ' A missing key still falls through to LoadRow. Either way the return URL ends up
                 ' as the list.

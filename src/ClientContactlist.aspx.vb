@@ -385,7 +385,6 @@ Public Class ClientContactlist
             End If
             gsExport = ClientContact.Export ' Get export parameter, used in header
             gsExportFile = ClientContact.TableVar ' Get export file, used in header
-            Dim sCharset As String = IIf(ew_NotEmpty("utf-8"), ";charset=utf-8", "") ' Charset
 
             ' Get grid add count
             Dim iGridAddCnt As Integer = ew_ConvertToInt(ew_Get("gridaddcnt"))

@@ -401,7 +401,6 @@ Partial Public Class CompanyApplicationServices_Archiveview
             End If
             gsExport = CompanyApplicationServices_Archive.Export ' Get export parameter, used in header
             gsExportFile = CompanyApplicationServices_Archive.TableVar ' Get export file, used in header
-            Dim sEmailContentType As String = CStr(Iif(ew_NotEmpty("utf-8"), ";charset=utf-8", ""))
 
             ' Setup export options
             If ew_Get("ID") <> "" Then
@@ -455,7 +454,6 @@ Partial Public Class CompanyApplicationServices_Archiveview
         '
         Public Sub Page_Main()
             Dim sReturnUrl As String = ""
-            Dim bMatchRecord As Boolean = False
             If IsPageRequest() Then ' Validate request
                 ' A request without an ID cannot show a record and is sent back to the list.
                 If ew_Get("ID") <> "" Then

@@ -537,9 +537,7 @@ Partial Public Class UserLanguagedelete
         Function DeleteRows() As Boolean
             Dim sWrkFilter As String = ""
             Dim sThisKey As String
-            Dim arKeyFlds As String()
             Dim dr As SqlDataReader = Nothing
-            Dim drDetail As SqlDataReader = Nothing
             Dim rsold As ArrayList
             ' The function name holds the running result; it starts True and each stage below may
             ' turn it False.
